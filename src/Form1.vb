@@ -39,12 +39,14 @@ Public Class Form1
             PathXMLDLL = PathXMLDLL & PathXML.Trim
         Catch ex As Exception
             MessageBox.Show("Error: " & ex.Message)
+            Exit Sub
         End Try
 
+        Dim TempFile As System.IO.StreamWriter = Nothing
         Try
             'File temporaneo
             Dim PathTemp As String = My.Computer.FileSystem.GetTempFileName.Trim
-            Dim TempFile As System.IO.StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(PathTemp, False)
+            TempFile = My.Computer.FileSystem.OpenTextFileWriter(PathTemp, False)
 
 
             ' A missing list gets a minimal skeleton so the read loop below still meets a closing
@@ -65,7 +67,7 @@ Public Class Form1
 
 
             'Apro file dll.xml
-            Using XXML As System.IO.StreamReader = My.Computer.FileSystem.OpenTextFileReader(PathXMLDLL.Trim, System.Text.Encoding.ASCII)
+            Using XXML As System.IO.StreamReader = My.Computer.FileSystem.OpenTextFileReader(PathXMLDLL.Trim, System.Text.Encoding.GetEncoding(1252))
                 Dim tstLine As String
 
                 'Cerco
@@ -110,14 +112,15 @@ Public Class Form1
                 My.Computer.FileSystem.RenameFile(PathXMLDLL.Trim, "dll.xml" & ".bak")
                 'Copio file temporaneo sul file origianale
                 My.Computer.FileSystem.CopyFile(PathTemp, My.Computer.FileSystem.GetParentPath(PathXMLDLL) & "\dll.xml".Trim)
-                'cancello file temporaneo
-                My.Computer.FileSystem.DeleteFile(PathTemp)
-                MsgBox(SyvivoDLL & vbCrLf & "back file: dll.CFG.BAK", MsgBoxStyle.Information)
+                MsgBox(SyvivoDLL & vbCrLf & "back file: dll.xml.bak", MsgBoxStyle.Information)
             End If
+            'cancello file temporaneo
+            My.Computer.FileSystem.DeleteFile(PathTemp)
 
             Me.Close()
 
         Catch ex As Exception
+            If TempFile IsNot Nothing Then TempFile.Close()
             MessageBox.Show(ex.Message)
         End Try
 

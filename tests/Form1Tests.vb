@@ -47,14 +47,16 @@ Public Class Form1Tests
     <Fact>
     Public Sub InsertsTheEntryBeforeTheClosingTagAndKeepsTheOldFile()
         Dim dir = Folder("Lockheed Martin/Prepar3D")
-        Dim old = "<SimBase.Document Type=""Launch"">" & vbLf & "   <Launch.Addon><Name>Other</Name></Launch.Addon>" & vbLf & "</SimBase.Document>" & vbLf
-        File.WriteAllText(Path.Combine(dir, "dll.xml"), old)
+        ' The list declares Windows-1252; an accented path in it must come through unchanged.
+        Dim latin = Text.Encoding.GetEncoding(1252)
+        Dim old = "<SimBase.Document Type=""Launch"">" & vbLf & "   <Launch.Addon><Path>C:\Café\Other.dll</Path></Launch.Addon>" & vbLf & "</SimBase.Document>" & vbLf
+        File.WriteAllText(Path.Combine(dir, "dll.xml"), old, latin)
         File.WriteAllText(Path.Combine(dir, "dll.xml.bak"), "older backup")
         Dim boxes As Integer
         Dim form = Patch("P3D", boxes)
-        Dim expected = ("<SimBase.Document Type=""Launch"">|   <Launch.Addon><Name>Other</Name></Launch.Addon>||" & Entry & "||</SimBase.Document>").Split("|"c)
+        Dim expected = ("<SimBase.Document Type=""Launch"">|   <Launch.Addon><Path>C:\Café\Other.dll</Path></Launch.Addon>||" & Entry & "||</SimBase.Document>").Split("|"c)
         Assert.Equal(expected, File.ReadAllLines(Path.Combine(dir, "dll.xml")))
-        Assert.Equal(old, File.ReadAllText(Path.Combine(dir, "dll.xml.bak")))
+        Assert.Equal(old, File.ReadAllText(Path.Combine(dir, "dll.xml.bak"), latin))
         Assert.Equal(1, boxes)
         Assert.True(form.IsDisposed)
     End Sub
