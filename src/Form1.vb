@@ -85,7 +85,7 @@ Public Class Form1
                         TempFile.WriteLine("   <Launch.Addon>")
                         TempFile.WriteLine("      <Name>" & SyvivoDLL.Trim & "</Name>")
                         TempFile.WriteLine("      <Disabled>False</Disabled>")
-                        TempFile.WriteLine("      <Path>" & ".\" & SyvivoDLL.Trim & ".dll</Path>")
+                        TempFile.WriteLine("      <Path>.\" & SyvivoDLL.Trim & ".dll</Path>")
                         TempFile.WriteLine("   </Launch.Addon>")
                         TempFile.WriteLine("")
                         TempFile.WriteLine(tstLine)
@@ -103,15 +103,15 @@ Public Class Form1
             If xTrovato = False Then
                 'DLL NON TROVATA
                 'cancello vecchio file .bak
-                If My.Computer.FileSystem.FileExists(PathXMLDLL.Trim & ".bak".Trim) = True Then
+                If My.Computer.FileSystem.FileExists(PathXMLDLL.Trim & ".bak") = True Then
                     ' The old backup is removed first because RenameFile throws when the target
                     ' name already exists.
-                    My.Computer.FileSystem.DeleteFile(PathXMLDLL.Trim & ".bak".Trim)
+                    My.Computer.FileSystem.DeleteFile(PathXMLDLL.Trim & ".bak")
                 End If
                 'Rinonimo file
-                My.Computer.FileSystem.RenameFile(PathXMLDLL.Trim, "dll.xml" & ".bak")
+                My.Computer.FileSystem.RenameFile(PathXMLDLL.Trim, "dll.xml.bak")
                 'Copio file temporaneo sul file origianale
-                My.Computer.FileSystem.CopyFile(PathTemp, My.Computer.FileSystem.GetParentPath(PathXMLDLL) & "\dll.xml".Trim)
+                My.Computer.FileSystem.CopyFile(PathTemp, My.Computer.FileSystem.GetParentPath(PathXMLDLL) & "\dll.xml")
                 MsgBox(SyvivoDLL & vbCrLf & "back file: dll.xml.bak", MsgBoxStyle.Information)
             End If
             'cancello file temporaneo
